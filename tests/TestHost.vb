@@ -1,0 +1,95 @@
+Imports System.Threading
+
+''' <summary>
+''' Starts the program as Sub Main does, on a thread of its own, and drives its forms from the test.
+''' Tests run one at a time (one collection): the program's state is global.
+''' </summary>
+Public Module TestHost
+
+    ''' <summary>
+    ''' The program's folder is Application.StartupPath, which under the test host is the host's own
+    ''' folder: its INI is made a link to the INI that the build copied beside the tests.
+    ''' </summary>
+    Public ReadOnly Property AppPath As String = fncAppPath()
+    Public ReadOnly Property LayoutFile As String = IO.Path.Combine(AppPath, "INI", "MT2901_顧客企画実績表.xml")
+    Public ReadOnly Property IniFile As String = IO.Path.Combine(AppPath, "INI", "初期設定.xml")
+    Private mthd As Thread
+
+    Private Function fncAppPath() As String
+        Dim strOwn As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
+        If Application.StartupPath <> strOwn Then
+            Process.Start("ln", "-sfn """ & strOwn & "/INI"" """ & Application.StartupPath & "/INI""").WaitForExit()
+        End If
+        Return Application.StartupPath
+    End Function
+
+    ''' <summary>Starts the program and waits for the range screen.</summary>
+    Public Sub StartProgram()
+        mthd = New Thread(Sub()
+                              gobjCommDB = New clsCommDB : gobjTenpo = New clsTenpo : gobjTanto = New clsTanto
+                              gobjKmf = New clsKmf : gobjSname = New clsSname : gobjKikaMf = New clsKikaMf
+                              gobjSystm = New clsSystm : mcnnMate = New NpgsqlConnection
+                              gdtbTenpo = New DataTable : gdtbTanto = New DataTable : gdtbsname = New DataTable
+                              gFrmプリント範囲 = New Frmプリント範囲.Frmプリント範囲 : gFrmMs_Get = New FrmMs_Get
+                              mMT2901.Main()
+                          End Sub)
+        mthd.SetApartmentState(ApartmentState.STA)
+        mthd.IsBackground = True
+        mthd.Start()
+        WaitFor(Function() gFrmプリント範囲 IsNot Nothing AndAlso gFrmプリント範囲.IsHandleCreated AndAlso gFrmプリント範囲.Visible)
+        UI(gFrmプリント範囲, Sub() Application.DoEvents())
+    End Sub
+
+    ''' <summary>Waits for the program to end.</summary>
+    Public Function Ended() As Boolean
+        Return mthd.Join(20000)
+    End Function
+
+    Public Sub WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal intMs As Integer = 20000)
+        Dim sw = Stopwatch.StartNew()
+        Do Until cond()
+            If sw.ElapsedMilliseconds > intMs Then Throw New TimeoutException("waited in vain")
+            Thread.Sleep(50)
+        Loop
+    End Sub
+
+    ''' <summary>Runs f on the form's thread and returns its value.</summary>
+    Public Function UI(Of T)(ByVal frm As Control, ByVal f As Func(Of T)) As T
+        Return frm.Invoke(f)
+    End Function
+
+    Public Sub UI(ByVal frm As Control, ByVal a As Action)
+        frm.Invoke(a)
+    End Sub
+
+    ''' <summary>Starts a on the form's thread without waiting (for what opens a modal form).</summary>
+    Public Sub Post(ByVal frm As Control, ByVal a As Action)
+        frm.BeginInvoke(a)
+    End Sub
+
+    ''' <summary>Waits for an open form of type T (other than those given) and returns it.</summary>
+    Public Function WaitForm(Of T As Form)(ParamArray ByVal notThese() As Form) As T
+        Dim frm As T = Nothing
+        WaitFor(Function()
+                    frm = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(f) f.Visible AndAlso Not notThese.Contains(f))
+                    Return frm IsNot Nothing
+                End Function)
+        Return frm
+    End Function
+
+    Public Function Sql(ByVal strSQL As String) As Object
+        Using cnn As New NpgsqlConnection("Host=localhost;Port=5432;Database=mt2901;Username=mt2901;Password=mt2901")
+            cnn.Open()
+            Using cmd As New NpgsqlCommand(strSQL, cnn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Empties company 1's stores, staff, customers, promotions and sales.</summary>
+    Public Sub ClearData()
+        Sql("DELETE FROM tenpo WHERE kaisya = 1; DELETE FROM tanto WHERE kaisya = 1; DELETE FROM kmf WHERE kaisya = 1;" &
+            "DELETE FROM kikamf WHERE kaisya = 1; DELETE FROM kikatr WHERE kaisya = 1; DELETE FROM urtzm WHERE kaisya = 1")
+    End Sub
+
+End Module
