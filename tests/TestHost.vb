@@ -77,6 +77,33 @@ Public Module TestHost
         Return frm
     End Function
 
+    ''' <summary>The function-key panel of a form.</summary>
+    Public Function KeyPanel(ByVal frm As Form) As cntFkeyPanel.cntFkeyPanel
+        Return frm.Controls.OfType(Of cntFkeyPanel.cntFkeyPanel).First()
+    End Function
+
+    ''' <summary>Presses function key n on the form's key panel, without waiting.</summary>
+    Public Sub PressKey(ByVal frm As Form, ByVal n As Integer)
+        Post(frm, Sub() KeyPanel(frm).cntFkey_Down_Chk(n))
+    End Sub
+
+    ''' <summary>Waits for a message box, closes it and returns its text.</summary>
+    Public Function WaitMessage() As String
+        Dim frm As Form = Nothing
+        WaitFor(Function()
+                    frm = Application.OpenForms.OfType(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+                    Return frm IsNot Nothing
+                End Function)
+        Dim strText As String = frm.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(frm)
+        UI(frm, Sub() frm.Close())
+        Return strText
+    End Function
+
+    ''' <summary>The text of message n of the message master.</summary>
+    Public Function Msg(ByVal n As Integer) As String
+        Return Sql("SELECT msg FROM msg WHERE no = " & n)
+    End Function
+
     Public Function Sql(ByVal strSQL As String) As Object
         Using cnn As New NpgsqlConnection("Host=localhost;Port=5432;Database=mt2901;Username=mt2901;Password=mt2901")
             cnn.Open()
