@@ -298,7 +298,7 @@ Public Class FrmMT2901_抽出表示
         Next
 
         If intCnt1 = 0 Then
-            MsgBox("企画選択されています。" & vbCrLf)
+            MsgBox("企画が選択されていません。" & vbCrLf)
             RtnStatus = False
         End If
 
@@ -872,7 +872,7 @@ Public Class FrmMT2901_抽出表示
         For mintKIKAKU_CO = 1 To mintKIKAKU_Max
 
 
-            CntFP1.mcntFPintPbar(1) = mintKIKAKU_Max    ' プログレスバー表示値
+            CntFP1.mcntFPintPbar(1) = mintKIKAKU_CO     ' プログレスバー表示値
             CntFP1.cntsubFP_Disp(6)                     ' プログレスバー表示
             CntFP1.Refresh()
 
@@ -1079,8 +1079,8 @@ Public Class FrmMT2901_抽出表示
 
     ''' <summary>
     ''' Each ratio reads only codes filled by the fetch steps (4, 8, 10, 11, 15, 16, 26, 27, 28) and
-    ''' never another ratio, so these lines can be reordered freely. Code 5 is a percentage: with
-    ''' code 4 = 150 and code 26 = 3,000 it gets 150 / 3000 * 100 = 5.
+    ''' never another ratio, so these lines can be reordered freely. Codes 5, 21 and 22 are percentages:
+    ''' with code 4 = 150 and code 26 = 3,000 code 5 gets 150 / 3000 * 100 = 5.
     ''' </summary>
     Private Sub Sub内部計算()
 
@@ -1099,9 +1099,9 @@ Public Class FrmMT2901_抽出表示
 
         Call subData_To_dtbMain_Syori(19, FncSub内部計算_Sub(28, 16))
 
-        Call subData_To_dtbMain_Syori(21, FncSub内部計算_Sub(16, 4))
+        Call subData_To_dtbMain_Syori(21, FncSub内部計算_Sub(16, 4) * 100)
 
-        Call subData_To_dtbMain_Syori(22, FncSub内部計算_Sub(15, 10))
+        Call subData_To_dtbMain_Syori(22, FncSub内部計算_Sub(15, 10) * 100)
 
         Call subData_To_dtbMain_Syori(23, FncSub内部計算_Sub(8, 16))
 

@@ -1,5 +1,7 @@
 Imports System.Threading
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' Starts the program as Sub Main does, on a thread of its own, and drives its forms from the test.
 ''' Tests run one at a time (one collection): the program's state is global.
@@ -48,7 +50,7 @@ Public Module TestHost
     Public Sub WaitFor(ByVal cond As Func(Of Boolean), Optional ByVal intMs As Integer = 20000)
         Dim sw = Stopwatch.StartNew()
         Do Until cond()
-            If sw.ElapsedMilliseconds > intMs Then Throw New TimeoutException("waited in vain")
+            If sw.ElapsedMilliseconds > intMs Then Throw New TimeoutException("waited in vain; open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType().Name & If(f.Visible, "+", "-") & " " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))))
             Thread.Sleep(50)
         Loop
     End Sub

@@ -32,7 +32,8 @@ Public Class Frm集計明細
     Public gblnCancel As Boolean
     Public gudtOutTable_1 As New DataTable
 
-    Private WithEvents mbgw As New System.ComponentModel.BackgroundWorker
+    Private mtsk As Threading.Tasks.Task(Of DataTable)       '問合せ中
+    Private WithEvents tmrWait As New Timer With {.Interval = 100}
     Private mcmd As NpgsqlCommand
     Private mblnStop As Boolean
     Private WithEvents btnCancel As New Button
@@ -110,35 +111,38 @@ Public Class Frm集計明細
         Return cmd
     End Function
 
+    ''' <summary>表示されたら問合せを別スレッドで始め、終わるのをタイマーで待つ。</summary>
     Private Sub Frm集計明細_VisibleChanged(sender As Object, e As EventArgs) Handles Me.VisibleChanged
-        If Visible AndAlso Not mbgw.IsBusy Then
+        If Visible AndAlso mtsk Is Nothing Then
             gblnCancel = True
             mblnStop = False
             mcmd = fncCommand()
-            mbgw.RunWorkerAsync()
+            mtsk = Threading.Tasks.Task.Run(Function()
+                                                Dim dtb As New DataTable
+                                                Using dr = mcmd.ExecuteReader()
+                                                    dtb.Load(dr)
+                                                End Using
+                                                Return dtb
+                                            End Function)
+            tmrWait.Start()
         End If
     End Sub
 
-    Private Sub mbgw_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles mbgw.DoWork
-        Dim dtb As New DataTable
-        Using da As New NpgsqlDataAdapter(mcmd)
-            da.Fill(dtb)
-        End Using
-        e.Result = dtb
-    End Sub
-
-    Private Sub mbgw_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles mbgw.RunWorkerCompleted
+    Private Sub tmrWait_Tick(sender As Object, e As EventArgs) Handles tmrWait.Tick
+        If Not mtsk.IsCompleted Then Exit Sub
+        tmrWait.Stop()
         mcmd.Dispose()
-        If e.Error Is Nothing AndAlso Not mblnStop Then
-            If gintDataTableNo = 1 Then gudtOutTable_1 = e.Result
+        If Not mtsk.IsFaulted AndAlso Not mblnStop Then
+            If gintDataTableNo = 1 Then gudtOutTable_1 = mtsk.Result
             gblnCancel = False
         End If
+        mtsk = Nothing
         Close()
     End Sub
 
     ''' <summary>集計中に閉じられたら取消: 問合せを止め、終わってから閉じる。</summary>
     Private Sub Frm集計明細_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If mbgw.IsBusy Then
+        If mtsk IsNot Nothing Then
             mblnStop = True
             e.Cancel = True
             Try
