@@ -8,7 +8,7 @@ Public Class mFrmRptPrint
 
     Friend WithEvents CntFP As New cntFkeyPanel.cntFkeyPanel
     Friend Viewer As New DataDynamics.ActiveReports.Viewer
-    Friend Document As DataDynamics.ActiveReports.Document
+    Public Document As DataDynamics.ActiveReports.Document
 
     Public Sub New()
         Text = "顧客企画実績表"

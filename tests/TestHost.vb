@@ -16,6 +16,7 @@ Public Module TestHost
     Public ReadOnly Property LayoutFile As String = IO.Path.Combine(AppPath, "INI", "MT2901_顧客企画実績表.xml")
     Public ReadOnly Property IniFile As String = IO.Path.Combine(AppPath, "INI", "初期設定.xml")
     Private mthd As Thread
+    Private mblnShown As Boolean
 
     Private Function fncAppPath() As String
         Dim strOwn As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
@@ -33,12 +34,14 @@ Public Module TestHost
                               gobjSystm = New clsSystm : mcnnMate = New NpgsqlConnection
                               gdtbTenpo = New DataTable : gdtbTanto = New DataTable : gdtbsname = New DataTable
                               gFrmプリント範囲 = New Frmプリント範囲.Frmプリント範囲 : gFrmMs_Get = New FrmMs_Get
+                              AddHandler gFrmプリント範囲.Frmプリント範囲_ShownGo, Sub() mblnShown = True
                               mMT2901.Main()
                           End Sub)
+        mblnShown = False
         mthd.SetApartmentState(ApartmentState.STA)
         mthd.IsBackground = True
         mthd.Start()
-        WaitFor(Function() gFrmプリント範囲 IsNot Nothing AndAlso gFrmプリント範囲.IsHandleCreated AndAlso gFrmプリント範囲.Visible)
+        WaitFor(Function() mblnShown)
         UI(gFrmプリント範囲, Sub() Application.DoEvents())
     End Sub
 

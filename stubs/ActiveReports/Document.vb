@@ -8,31 +8,25 @@ Public Class Document
     Public Property PageHeight As Single = 8.27F
     Public ReadOnly Property Pages As New List(Of Page)
 
-    ''' <summary>Draws page intIndex; g's units become inches.</summary>
-    Public Sub DrawPage(ByVal g As Graphics, ByVal intIndex As Integer)
-        g.PageUnit = GraphicsUnit.Inch
+    ''' <summary>Draws page intIndex at sngDpi units to the inch of g.</summary>
+    Public Sub DrawPage(ByVal g As Graphics, ByVal intIndex As Integer, ByVal sngDpi As Single)
         g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
         For Each itm In Pages(intIndex).Items
+            Dim rct As New RectangleF(itm.Rect.X * sngDpi, itm.Rect.Y * sngDpi, itm.Rect.Width * sngDpi, itm.Rect.Height * sngDpi)
             Select Case itm.Kind
                 Case 1
-                    Using pen As New Pen(itm.Color, 0.01F)
-                        g.DrawLine(pen, itm.Rect.Left, itm.Rect.Top, itm.Rect.Right, itm.Rect.Bottom)
-                    End Using
+                    g.DrawLine(Pens.Black, rct.Left, rct.Top, rct.Right, rct.Bottom)
                 Case 2
                     Using br As New SolidBrush(itm.Color)
-                        g.FillRectangle(br, itm.Rect)
+                        g.FillRectangle(br, rct)
                     End Using
                 Case Else
-                    If itm.Border Then
-                        Using pen As New Pen(Color.Black, 0.01F)
-                            g.DrawRectangle(pen, itm.Rect.X, itm.Rect.Y, itm.Rect.Width, itm.Rect.Height)
-                        End Using
-                    End If
-                    Using fnt As New Font(Page.FontName, itm.FontSize, If(itm.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Point),
+                    If itm.Border Then g.DrawRectangle(Pens.Black, rct.X, rct.Y, rct.Width, rct.Height)
+                    Using fnt As New Font(Page.FontName, itm.FontSize * sngDpi / 72, If(itm.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel),
                           fmt As New StringFormat(StringFormatFlags.NoWrap)
                         fmt.Alignment = If(itm.Alignment = "Right", StringAlignment.Far, If(itm.Alignment = "Center", StringAlignment.Center, StringAlignment.Near))
                         fmt.LineAlignment = StringAlignment.Center
-                        g.DrawString(itm.Text, fnt, Brushes.Black, itm.Rect, fmt)
+                        g.DrawString(itm.Text, fnt, Brushes.Black, rct, fmt)
                     End Using
             End Select
         Next
@@ -46,8 +40,9 @@ Public Class Document
             pd.DocumentName = "Report"
             Dim intPage As Integer = 0
             AddHandler pd.PrintPage, Sub(sender, e)
+                                         e.Graphics.PageUnit = GraphicsUnit.Display
                                          e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY)
-                                         DrawPage(e.Graphics, intPage)
+                                         DrawPage(e.Graphics, intPage, 100)
                                          intPage += 1
                                          e.HasMorePages = intPage < Pages.Count
                                      End Sub
@@ -98,7 +93,7 @@ Public Class Viewer
                 bmp.SetResolution(96, 96)
                 Using g = Graphics.FromImage(bmp)
                     g.Clear(Color.White)
-                    mdoc.DrawPage(g, i)
+                    mdoc.DrawPage(g, i, 96)
                 End Using
                 Controls.Add(New PictureBox With {.Image = bmp, .Size = bmp.Size, .Location = New Point(8, y)})
                 y += bmp.Height + 8
