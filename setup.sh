@@ -22,7 +22,7 @@ su postgres -c "psql -qtAc \"SELECT 1 FROM pg_database WHERE datname='mt2901'\""
   su postgres -c "createdb -O mt2901 mt2901"
 PGPASSWORD=mt2901 psql -q -h localhost -U mt2901 -d mt2901 -v ON_ERROR_STOP=1 -f db/schema.sql
 
-# CUPS with the CUPS-PDF queue "PDF" as the default printer (a print lands in /var/spool/cups-pdf/ANONYMOUS)
+# CUPS with the CUPS-PDF queue "PDF" as the default printer (a print lands in ~/PDF of the user)
 pgrep -x cupsd >/dev/null || (/usr/sbin/cupsd && sleep 2)
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null ||
   lpadmin -p PDF -E -v cups-pdf:/ -m "$(lpinfo -m | grep -i cups-pdf | head -1 | cut -d' ' -f1)"

@@ -171,11 +171,10 @@ Public Class FrmMT2901_抽出表示
                 frmPR.ShowDialog()
                 frmPR = Nothing
 
-            ' Unlike Case 5, no data is fetched before the dialog opens here or under PDF; the
-            ' tables keep what the last F5 run left. The check still refills mudtKIKAKU and
-            ' mintKIKAKU_Max from the current ticks.
+            ' As under Case 5, the data of the current ticks is fetched before the dialog opens here
+            ' and under PDF.
             Case 6      '即印字
-                If Not fnc実行条件チェック() Then
+                If Not fnc実行条件チェック() OrElse Not Fncデータ取得実行() Then
                     Exit Sub
                 End If
 
@@ -212,6 +211,9 @@ Public Class FrmMT2901_抽出表示
                     End With
                     CntFP1.cntsubFP_Disp(5)
 
+                    Exit Sub
+                End If
+                If Not Fncデータ取得実行() Then
                     Exit Sub
                 End If
 

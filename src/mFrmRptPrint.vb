@@ -41,6 +41,9 @@ Public Class mFrmRptPrint
             Case 2
                 Document.Print(gstrPrinterNm)
                 Close()
+            Case 3
+                DataDynamics.ActiveReports.Export.PdfExport.Export(Document, gobjCommDB.mstrCSV_Write_File_Name)
+                Close()
         End Select
     End Sub
 

@@ -22,8 +22,8 @@ Public Class Document
                     End Using
                 Case Else
                     If itm.Border Then g.DrawRectangle(Pens.Black, rct.X, rct.Y, rct.Width, rct.Height)
-                    Using fnt As New Font(Page.FontName, itm.FontSize * sngDpi / 72, If(itm.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel),
-                          fmt As New StringFormat(StringFormatFlags.NoWrap)
+                    Using fnt As New Font(Page.FontName, itm.FontSize, If(itm.Bold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Point),
+                          fmt As New StringFormat(StringFormatFlags.NoWrap Or StringFormatFlags.NoClip)
                         fmt.Alignment = If(itm.Alignment = "Right", StringAlignment.Far, If(itm.Alignment = "Center", StringAlignment.Center, StringAlignment.Near))
                         fmt.LineAlignment = StringAlignment.Center
                         g.DrawString(itm.Text, fnt, Brushes.Black, rct, fmt)
@@ -40,9 +40,9 @@ Public Class Document
             pd.DocumentName = "Report"
             Dim intPage As Integer = 0
             AddHandler pd.PrintPage, Sub(sender, e)
-                                         e.Graphics.PageUnit = GraphicsUnit.Display
-                                         e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY)
-                                         DrawPage(e.Graphics, intPage, 100)
+                                         e.Graphics.PageUnit = GraphicsUnit.Point
+                                         e.Graphics.TranslateTransform(-e.PageSettings.HardMarginX * 0.72F, -e.PageSettings.HardMarginY * 0.72F)
+                                         DrawPage(e.Graphics, intPage, 72)
                                          intPage += 1
                                          e.HasMorePages = intPage < Pages.Count
                                      End Sub
