@@ -174,7 +174,7 @@ Public Class Frmプリント範囲
         Dim intTag() As Integer = chk.Tag
         Dim blnChecked As Boolean = If(TypeOf chk Is RadioButton, CType(chk, RadioButton).Checked, CType(chk, CheckBox).Checked)
         Dim udtData() As udtボックス項目Data = If(intTag(2) = 1, gudtラジオボックス項目Data, gudtチェックボックス項目Data)
-        Dim obj As Object = udtData(intTag(0))
+        Dim obj As ValueType = udtData(intTag(0))      'ValueType: VB copies an Object box before SetValue
         GetType(udtボックス項目Data).GetField("mblnchkNm" & intTag(1) & "_Chk").SetValue(obj, blnChecked)
         udtData(intTag(0)) = obj
         If intTag(2) = 1 Then
