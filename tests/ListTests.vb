@@ -31,20 +31,21 @@ Public Class ListTests
                       Function(r) $"{r.Cells("TENPO").Value} {r.Cells("TENPONM").Value} {r.Cells("CD").Value} {r.Cells("COUNT").Value}").ToArray())
         Assert.Equal({"2 駅前店 11 3", "1 本店 10 2"}, rows)
         Assert.Equal("2024/01/01", UI(lst, Function() lst.lblDATE_S.Text))
-        PressKey(lst, 1)
-        WaitFor(Function() Not lst.Visible)
-        PressKey(gFrmプリント範囲, 1)
-        Assert.True(Ended())
+        ReportTableTests.EndProgram(lst)
     End Sub
 
     <Fact>
-    Public Sub F12OnABadRangeShowsMessage17AndOnAnEmptyResultMessage15()
+    Public Sub F12OnABadRangeShowsMessage17F3ClearsItAndAnEmptyResultShowsMessage15()
         InsertPromotions()
         StartProgram()
         Dim frm = gFrmプリント範囲
         RunF12("20241231", "20240101")
         WaitFor(Function() UI(frm, Function() frm.Controls.Find("lblMsg", True)(0).Text) = Msg(17))
         Assert.True(frm.mblnERR_On)
+        ' F3 中止 takes the entry back to the initial values, without the error
+        PressKey(frm, 3)
+        WaitFor(Function() UI(frm, Function() frm.txt日付From.Text) = "0000/00/00")
+        Assert.False(frm.mblnERR_On)
         RunF12("20300101", "20301231")
         Assert.Equal(Msg(15), WaitMessage())
         Assert.False(Application.OpenForms.OfType(Of FrmMT2901_抽出表示).Any(Function(f) f.Visible))

@@ -27,6 +27,13 @@ Public MustInherit Class clsMaster
         End Try
     End Function
 
+    ''' <summary>会社のコードと名称のマスタ strTable を dtb(CD, NM) に読み直し、件数を返す。</summary>
+    Protected Function fncCD_NM_Get(ByVal dtb As DataTable, ByVal strTable As String, ByVal intKaisya As Integer) As Integer
+        dtb.Clear()
+        fncSQL_Fill(dtb, "SELECT cd AS ""CD"", nm AS ""NM"" FROM " & strTable & " WHERE kaisya = @p0 ORDER BY cd", intKaisya)
+        Return dtb.Rows.Count
+    End Function
+
     ''' <summary>先頭の値(行が無ければ Nothing)。失敗は例外。</summary>
     Protected Function fncSQL_Scalar(ByVal strSQL As String, ByVal ParamArray objPara() As Object) As Object
         Using cmd = fncCommand(strSQL, objPara)
@@ -43,9 +50,7 @@ Public Class clsTenpo
 
     ''' <summary>会社の店舗を dtb(CD, NM) に読み、件数を返す。</summary>
     Public Function fncSQL_DataTable_Index_Get(ByVal dtb As DataTable) As Integer
-        dtb.Clear()
-        fncSQL_Fill(dtb, "SELECT cd AS ""CD"", nm AS ""NM"" FROM tenpo WHERE kaisya = @p0 ORDER BY cd", mintKAISYA)
-        Return dtb.Rows.Count
+        Return fncCD_NM_Get(dtb, "tenpo", mintKAISYA)
     End Function
 End Class
 
@@ -56,9 +61,7 @@ Public Class clsTanto
 
     ''' <summary>会社の担当者を dtb(CD, NM) に読み、件数を返す。</summary>
     Public Function fncSQL_DataTable_Index_Get(ByVal dtb As DataTable) As Integer
-        dtb.Clear()
-        fncSQL_Fill(dtb, "SELECT cd AS ""CD"", nm AS ""NM"" FROM tanto WHERE kaisya = @p0 ORDER BY cd", mintKAISYA)
-        Return dtb.Rows.Count
+        Return fncCD_NM_Get(dtb, "tanto", mintKAISYA)
     End Function
 End Class
 
