@@ -27,10 +27,16 @@ Public Class ListTests
         StartProgram()
         RunF12("20240101", "2024/12/31")
         Dim lst = WaitForm(Of FrmMT2901_抽出表示)()
-        Dim rows = UI(lst, Function() lst.dgvMT2901.Rows.Cast(Of DataGridViewRow).Select(
+        Dim rows = Function() UI(lst, Function() lst.dgvMT2901.Rows.Cast(Of DataGridViewRow).Select(
                       Function(r) $"{r.Cells("TENPO").Value} {r.Cells("TENPONM").Value} {r.Cells("CD").Value} {r.Cells("COUNT").Value}").ToArray())
-        Assert.Equal({"2 駅前店 11 3", "1 本店 10 2"}, rows)
+        Assert.Equal({"2 駅前店 11 3", "1 本店 10 2"}, rows())
         Assert.Equal("2024/01/01", UI(lst, Function() lst.lblDATE_S.Text))
+        ' F1 戻る, then F12 again on another range
+        PressKey(lst, 1)
+        WaitFor(Function() Not lst.Visible)
+        RunF12("20240601", "20241231")
+        WaitFor(Function() lst.Visible)
+        Assert.Equal({"2 駅前店 11 3"}, rows())
         ReportTableTests.EndProgram(lst)
     End Sub
 
