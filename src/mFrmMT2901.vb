@@ -235,6 +235,7 @@ Public Class mFrmMT2901
             AddHandler .Frmプリント範囲_Chk2chg, AddressOf gFrmプリント範囲_Chk2Chg
 
             .mstr画面定義_File = mstr画面定義_File
+            .glngIni担当者 = glngIni担当者
             ' After each assignment below, both forms hold the same array object. The array made
             ' by ReDim is dropped, and values changed on the range form are seen here too.
             ReDim .gudtCommandData(gudtCommandData.Length)

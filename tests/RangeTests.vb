@@ -36,6 +36,7 @@ Public Class RangeTests
         Assert.Equal("00042", UI(gFrmプリント範囲, Function() gFrmプリント範囲.CntHP.Controls("lblHP8").Text))
         PressKey(gFrmプリント範囲, 1)
         Assert.True(Ended())
+        Assert.Equal("00042", Xml(IniFile).Root.Element("Xml担当者").Value)
     End Sub
 
     <Fact>

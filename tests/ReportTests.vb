@@ -52,7 +52,8 @@ Public Class ReportTests
         Assert.DoesNotContain(items, Function(i) i.Text = "/")
         Dim lbl = items.Single(Function(i) i.Text = "頁:")
         Assert.Equal(9.66F + 0.4F, lbl.Rect.Left, 3)
-        Assert.Single(items, Function(i) i.Text = "1" AndAlso Math.Abs(i.Rect.Top - lbl.Rect.Top) < 0.01)
+        Dim tot = items.Single(Function(i) i.Kind = 0 AndAlso Math.Abs(i.Rect.Left - (10.15F + 0.4F)) < 0.01 AndAlso Math.Abs(i.Rect.Top - lbl.Rect.Top) < 0.01)
+        Assert.Equal("1", tot.Text.Trim)
         ReportTableTests.EndProgram(lst)
     End Sub
 

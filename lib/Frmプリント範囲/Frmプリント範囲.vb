@@ -352,6 +352,13 @@ Public Class FrmMs_Get
         AddHandler dgvList.CellDoubleClick, Sub() DialogResult = DialogResult.OK
     End Sub
 
+    ' The grid would take Enter to move to the next row; here it picks the current one.
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If keyData <> Keys.Enter Then Return MyBase.ProcessCmdKey(msg, keyData)
+        DialogResult = DialogResult.OK
+        Return True
+    End Function
+
     ''' <summary>一覧を見せ、選ばれた行のコードを返す(取消は "")。</summary>
     Public Function fnc選択(ByVal strTitle As String, ByVal dtrList() As DataRow, ByVal strCD As String) As String
         Text = strTitle & " 選択"
