@@ -14,7 +14,10 @@ fi
 # PostgreSQL: role and database mt2901 (as in src/INI/初期設定.xml), then the schema
 ver=$(ls /usr/lib/postgresql | sort -n | tail -1)
 pg_lsclusters -h | grep -q "^$ver main" || pg_createcluster "$ver" main >/dev/null
-pg_ctlcluster "$ver" main start 2>/dev/null || true
+if ! pg_ctlcluster "$ver" main status >/dev/null 2>&1; then
+  rm -f /var/run/postgresql/.s.PGSQL.*   # a socket lock left by a server that no longer runs
+  pg_ctlcluster "$ver" main start
+fi
 for i in $(seq 30); do pg_isready -q -h localhost && break; sleep 1; done
 su postgres -c "psql -qtAc \"SELECT 1 FROM pg_roles WHERE rolname='mt2901'\"" | grep -q 1 ||
   su postgres -c "psql -qc \"CREATE ROLE mt2901 LOGIN PASSWORD 'mt2901'\""
