@@ -169,7 +169,7 @@ Public Class FrmMT2901_抽出表示
                 ' 3 for PDF.
                 gintPrintType = 1
                 frmPR.ShowDialog()
-                frmPR = Nothing
+                frmPR.Dispose()
 
             ' As under Case 5, the data of the current ticks is fetched before the dialog opens here
             ' and under PDF.
@@ -190,7 +190,7 @@ Public Class FrmMT2901_抽出表示
 
                 gintPrintType = 2
                 frmPR.ShowDialog()
-                frmPR = Nothing
+                frmPR.Dispose()
 
                 With gobjCommDB
                     If .FncGET_MSG(25, 25) = True Then
@@ -229,7 +229,7 @@ Public Class FrmMT2901_抽出表示
                 If ReturnStatus = 0 Then
                     gintPrintType = 3
                     frmPR.ShowDialog()
-                    frmPR = Nothing
+                    frmPR.Dispose()
                 End If
 
             Case 8       ' ＣＳＶ書き出し
@@ -269,6 +269,7 @@ Public Class FrmMT2901_抽出表示
 
         mintKIKAKU_Max = 0
         Dim intCnt1 As Integer = 0
+        dgvMT2901.EndEdit()     ' the tick box last clicked is still in edit; its tick counts too
 
         For intRow As Integer = 0 To dgvMT2901.RowCount - 1
 

@@ -887,7 +887,7 @@ Public Class mFrmMT2901
                 If .gudt項目Data(1).mintFlag = 1 Then
                     .txt店舗From.Focus()
                 Else
-                    .txt年月日From.Focus()
+                    .txt日付From.Focus()
                     .Sub店舗自由選択()
                 End If
             Else
@@ -1168,7 +1168,7 @@ Public Class mFrmMT2901
                 Case 17
                     Frm = New FrmMT2901_設定
                     Frm.ShowDialog()
-                    Frm = Nothing
+                    Frm.Dispose()
                     .CntFP.cntsubFP_Disp(1)
                 Case 1
                     ' The operator chosen on the range form is copied back so that FormClosed

@@ -17,10 +17,16 @@ Public Class ReportTableTests
         Return WaitForm(Of FrmMT2901_抽出表示)()
     End Function
 
+    ''' <summary>Clicks the tick box of each row, as the user does: the last click is left an open edit.</summary>
     Public Shared Sub Tick(ByVal lst As FrmMT2901_抽出表示, ParamArray ByVal intRows() As Integer)
         UI(lst, Sub()
+                    Dim dgv = lst.dgvMT2901
                     For Each r In intRows
-                        lst.dgvMT2901.Rows(r).Cells("FLAG").Value = True
+                        Dim rc = dgv.GetCellDisplayRectangle(dgv.Columns("FLAG").Index, r, False)
+                        Dim arg As New MouseEventArgs(MouseButtons.Left, 1, rc.X + rc.Width \ 2, rc.Y + rc.Height \ 2, 0)
+                        For Each strOn In {"OnMouseDown", "OnMouseUp", "OnMouseClick"}
+                            GetType(DataGridView).GetMethod(strOn, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, {arg})
+                        Next
                     Next
                 End Sub)
     End Sub
