@@ -14,11 +14,14 @@ fi
 # PostgreSQL: role and database mt2901 (as in src/INI/初期設定.xml), then the schema
 ver=$(ls /usr/lib/postgresql | sort -n | tail -1)
 pg_lsclusters -h | grep -q "^$ver main" || pg_createcluster "$ver" main >/dev/null
-if ! pg_ctlcluster "$ver" main status >/dev/null 2>&1; then
-  rm -f /var/run/postgresql/.s.PGSQL.*   # a socket lock left by a server that no longer runs
-  pg_ctlcluster "$ver" main start
+if ! pg_isready -q -h localhost; then
+  # a server that no longer runs leaves its pid file and socket lock; another process may now hold that PID
+  pgrep -u postgres -x postgres >/dev/null ||
+    rm -f /var/run/postgresql/.s.PGSQL.* "/var/lib/postgresql/$ver/main/postmaster.pid"
+  pg_ctlcluster "$ver" main start || true
 fi
 for i in $(seq 30); do pg_isready -q -h localhost && break; sleep 1; done
+pg_isready -h localhost || { tail -n 5 "/var/log/postgresql/postgresql-$ver-main.log"; exit 1; }
 su postgres -c "psql -qtAc \"SELECT 1 FROM pg_roles WHERE rolname='mt2901'\"" | grep -q 1 ||
   su postgres -c "psql -qc \"CREATE ROLE mt2901 LOGIN PASSWORD 'mt2901'\""
 su postgres -c "psql -qtAc \"SELECT 1 FROM pg_database WHERE datname='mt2901'\"" | grep -q 1 ||
