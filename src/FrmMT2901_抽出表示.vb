@@ -140,9 +140,8 @@ Public Class FrmMT2901_抽出表示
         ' KeyDownイベントハンドラ
 
         If e.KeyCode >= Keys.F1 And e.KeyCode <= Keys.F24 Then
-            ' Keys.F1 is 112, so subtracting 111 maps F1 to F24 onto key numbers 1 to 24, the
-            ' indexes used by CntFP1 and Fkey.
-            CntFP1.cntFkey_Down_Chk(e.KeyCode - 111)
+            ' F1 to F24 map onto key numbers 1 to 24, the indexes used by CntFP1 and Fkey.
+            CntFP1.cntFkey_Down_Chk(e.KeyCode - Keys.F1 + 1)
         End If
 
     End Sub
