@@ -205,9 +205,7 @@ Public Class FrmMT2901_抽出表示
                 ' already shown the reason.
                 If Not fnc実行条件チェック() Then
 
-                    With gobjCommDB
-                        CntFP1.mcntFPstrMsg = ""
-                    End With
+                    CntFP1.mcntFPstrMsg = ""
                     CntFP1.cntsubFP_Disp(5)
 
                     Exit Sub
@@ -247,8 +245,6 @@ Public Class FrmMT2901_抽出表示
     Private Function fnc実行条件チェック() As Boolean
 
         Dim RtnStatus As Boolean = True
-
-        Dim intCnt1 As Integer = 0
 
         RtnStatus = FncFlag_Check()
 
@@ -308,7 +304,6 @@ Public Class FrmMT2901_抽出表示
     End Function
     Private Sub subＣＳＶ書出処理()
 
-        Dim wstrMsg As String
         Dim ReturnStatus As Integer
 
         With gobjCommDB
@@ -335,7 +330,6 @@ Public Class FrmMT2901_抽出表示
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
-        wstrMsg = gobjCommDB.mstrCSV_Write_File_Name
         ReturnStatus = gobjCommDB.mintCSV_Write_Status
 
         ' Status 0 means a file was chosen. Statuses 1 and 2 show messages 21 and 22; any other
@@ -386,7 +380,6 @@ Public Class FrmMT2901_抽出表示
     Private Function fncCSV_Write_Head() As Boolean
 
         Dim wstrBuf As String = ""                          ' CVS出力データ
-        Dim wstrMode As String
 
         wstrBuf = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "(" & gstrPGMID & ")" & vbNewLine
 
@@ -631,7 +624,6 @@ Public Class FrmMT2901_抽出表示
 
         Dim objKey(0) As Object
         Dim RowFind As DataRow
-        Dim intPrice As Integer
 
         objKey(0) = 2
         RowFind = gdtbMain_Disp.Rows.Find(objKey)
@@ -769,7 +761,6 @@ Public Class FrmMT2901_抽出表示
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
 
-        Dim wstrMsg As String
         Dim ReturnStatus As Integer
 
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -778,7 +769,6 @@ Public Class FrmMT2901_抽出表示
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
-        wstrMsg = gobjCommDB.mstrCSV_Write_File_Name
         ReturnStatus = gobjCommDB.mintCSV_Write_Status
 
         If ReturnStatus = 0 Then
@@ -821,7 +811,6 @@ Public Class FrmMT2901_抽出表示
     Private Function Fncデータ取得実行() As Boolean
 
         Dim RtnStatus As Boolean
-        Dim wstrMsg As String = ""
         Dim intCnt As Integer
         Dim objKey(0) As Object
         Dim RowFind As DataRow

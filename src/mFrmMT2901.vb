@@ -808,8 +808,6 @@ Public Class mFrmMT2901
     ''' 店舗マスタ読込
     ''' </summary>
     Private Sub subMF_Index_Get_Tenpo()
-        Dim lngIX As Integer        'INDEX
-
         Dim parrymykeys(0) As DataColumn
         parrymykeys(0) = gdtbTenpo.Columns.Add("CD", GetType(Integer))
         gdtbTenpo.PrimaryKey = parrymykeys
@@ -817,7 +815,7 @@ Public Class mFrmMT2901
 
         With gobjTenpo
             .mintKAISYA = gintIni会社
-            lngIX = .fncSQL_DataTable_Index_Get(gdtbTenpo)
+            .fncSQL_DataTable_Index_Get(gdtbTenpo)
         End With
     End Sub
 
@@ -825,8 +823,6 @@ Public Class mFrmMT2901
     ''' 担当者マスタ読込
     ''' </summary>
     Private Sub subMF_Index_Get_Tanto()
-        Dim lngIX As Integer        'INDEX
-
         Dim parrymykeys(0) As DataColumn
         parrymykeys(0) = gdtbTanto.Columns.Add("CD", GetType(Long))
         gdtbTanto.PrimaryKey = parrymykeys
@@ -834,7 +830,7 @@ Public Class mFrmMT2901
 
         With gobjTanto
             .mintKAISYA = gintIni会社
-            lngIX = .fncSQL_DataTable_Index_Get(gdtbTanto)
+            .fncSQL_DataTable_Index_Get(gdtbTanto)
         End With
     End Sub
 
@@ -842,8 +838,6 @@ Public Class mFrmMT2901
     ''' SNAMEマスタ読込
     ''' </summary>
     Private Sub subMF_Index_Get_SName()
-        Dim lngIX As Integer        'INDEX
-
         Dim parrymykeys(1) As DataColumn
         parrymykeys(0) = gdtbsname.Columns.Add("MAIN", GetType(Integer))
         parrymykeys(1) = gdtbsname.Columns.Add("SUB", GetType(Long))
@@ -852,7 +846,7 @@ Public Class mFrmMT2901
 
         With gobjSname
             .mintKaisya = gintIni会社
-            lngIX = .fncSQL_DataTable_Index_Get(gdtbsname)
+            .fncSQL_DataTable_Index_Get(gdtbsname)
         End With
     End Sub
 
@@ -1157,7 +1151,6 @@ Public Class mFrmMT2901
     ''' settings dialog. Any other key only refreshes the key display.
     ''' </summary>
     Private Sub gFrmプリント範囲_Out(ByVal e As Integer)
-        Dim objPrintRpt As New mFrmRptPrint
         Dim Frm As FrmMT2901_設定
 
         With gFrmプリント範囲
