@@ -529,7 +529,7 @@ Public Class FrmMT2901_抽出表示
     ''' Maps rank 3, 2, 1, 0 to A, B, C, Z, or to lower case when intType is not 1. Any other rank
     ''' gives an empty string.
     ''' </summary>
-    Private Function FncRANK_Nmae(ByVal intType As Integer, ByVal intRanku As Integer) As String
+    Private Function FncRANK_Name(ByVal intType As Integer, ByVal intRanku As Integer) As String
 
         Dim wstrData As String = ""
 

@@ -16,7 +16,7 @@ Public Class RptMT2901_Out
     ''' Row count is read once, when the report object is built, so rows added to gdtbMain_DispPR
     ''' later are never printed.
     ''' </summary>
-    Dim mintDitailMax As Integer = gdtbMain_DispPR.Rows.Count
+    Dim mintDetailMax As Integer = gdtbMain_DispPR.Rows.Count
 
     Dim mintMaxPage As Integer
     Dim mintPage As Integer
@@ -86,15 +86,15 @@ Public Class RptMT2901_Out
         lblH002.Text = gudt帳票ヘッダー項目Data(intI).mstrHeaderNm2
 
         ' The progress maximum is the full row count, including rows hidden by code.
-        gcntFP.mcntFPintPbar(0) = mintDitailMax
+        gcntFP.mcntFPintPbar(0) = mintDetailMax
 
     End Sub
 
 
-    Private Sub RptMT2901_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
+    Private Sub RptMT2901_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
         ' Past the last row, fetching stops. With zero rows, the first fetch already ends the
         ' report.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True
             Exit Sub
         End If

@@ -381,10 +381,10 @@ Public Class mFrmMT2901
     ''' and "x" or "" gives 0.
     ''' </summary>
     Private Sub subCommand_処理()
-        If gudtCommandData(1).mstrConnand = "" Then
+        If gudtCommandData(1).mstrCommand = "" Then
             gint処理タイプ = 0
         Else
-            gint処理タイプ = Val(gudtCommandData(1).mstrConnand)
+            gint処理タイプ = Val(gudtCommandData(1).mstrCommand)
         End If
     End Sub
     Public Sub New()
@@ -710,15 +710,15 @@ Public Class mFrmMT2901
         For i As Integer = 0 To strData.GetUpperBound(0)
             Select Case i
                 Case Is = 0 '(なし)
-                    gudtCommandData(1).mstrConnand = strData(0)
+                    gudtCommandData(1).mstrCommand = strData(0)
                 Case Is = 1 'Ｋｅｙ
-                    gudtCommandData(2).mstrConnand = strData(1)
+                    gudtCommandData(2).mstrCommand = strData(1)
                 Case Is = 2 'プリント処理Ｎｏ　　[0:なし、1:休看データ作成、2:休看データ作成（２Ｆ)]
-                    gudtCommandData(3).mstrConnand = strData(2)
+                    gudtCommandData(3).mstrCommand = strData(2)
                 Case Is = 3 '日付１[20090831]
-                    gudtCommandData(4).mstrConnand = strData(3)
+                    gudtCommandData(4).mstrCommand = strData(3)
                 Case Is = 4 '(予備)
-                    gudtCommandData(5).mstrConnand = strData(4)
+                    gudtCommandData(5).mstrCommand = strData(4)
             End Select
         Next i
     End Sub

@@ -53,7 +53,7 @@ Public Module mCls共通処理
 
     ''' <summary>起動時のコマンド引数</summary>
     Public Structure udtCommandData
-        Public mstrConnand As String
+        Public mstrCommand As String
     End Structure
 
     ''' <summary>チェックボックス・ラジオボックスのグループ(選択肢 1～8)</summary>
