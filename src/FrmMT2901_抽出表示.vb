@@ -1,7 +1,7 @@
 Imports System.Data.OracleClient
 Imports System.Drawing.Printing
-Imports ActiveReports.Document
-Imports ActiveReports.Export
+Imports DataDynamics.ActiveReports.Document
+Imports DataDynamics.ActiveReports.Export
 
 Public Class FrmMT2901_抽出表示
     Public strPrinter As String = ""            ' プリンター名
